@@ -5,7 +5,7 @@ Public Class ChannelSourceInfo
     ''' info is read by position: name, location, params, description. With fewer than four
     ''' entries, the later properties have no subitem to index and throw.
     ''' </summary>
-    Public Sub New(ByVal info() As String)
+    Public Sub New(ByVal ParamArray info() As String)
         MyBase.New(info)
     End Sub
 

@@ -37,7 +37,7 @@ Public Class OpenChannelDialog
                 End If
             ElseIf TypeOf helper Is NetworkFileConfigureHelper Then
                 Dim netHelper As NetworkFileConfigureHelper = CType(helper, NetworkFileConfigureHelper)
-                netHelper.SetValue("Host", cbURL.Text)
+                netHelper.SetValue("URL", cbURL.Text)
                 netHelper.Account = cbAcc.Text
                 netHelper.Password = tbPwd.Text
             ElseIf TypeOf helper Is com.telvetia.VideoCapture.LocalDeviceConfigureHelper Then

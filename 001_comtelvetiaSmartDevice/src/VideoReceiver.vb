@@ -64,7 +64,7 @@ Public Class VideoReceiver
   ''' <summary>
   ''' The history file sits in the executable's folder.
   ''' </summary>
-  Private HISTORY_FILE_PATH As String = IO.Path.Combine(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase), "history.log")
+  Private HISTORY_FILE_PATH As String = IO.Path.Combine(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location), "history.log")
   Private myRetryCnt As Integer = 0
 
   Private Sub LoadHistory()
@@ -272,7 +272,7 @@ Public Class VideoReceiver
           End With
         ElseIf TypeOf cfg Is NetworkFileConfigureHelper Then
           With CType(cfg, NetworkFileConfigureHelper)
-            .SetValue("Host", sURL(1))
+            .SetValue("URL", sURL(1))
             .Account = sURL(2)
             .Password = sURL(3)
           End With
@@ -607,9 +607,9 @@ Public Class VideoReceiver
       If lostFrameCount > 20 Then
         disableSource()
       End If
-      ' Refresh goes through Invoke so it runs on the form's thread, whichever thread raised the
-      ' event.
-      Me.Invoke(New RefreshDelegate(AddressOf Viewer.Refresh))
+      ' Refresh goes through BeginInvoke so it runs on the form's thread, whichever thread raised
+      ' the event, without waiting for it.
+      Me.BeginInvoke(New RefreshDelegate(AddressOf Viewer.Refresh))
     Catch ex As Exception
 
     End Try
@@ -623,7 +623,7 @@ Public Class VideoReceiver
       ' Each frame is scaled from its own full size into destRect, which resetImg sets to the
       ' bitmap size. Frames of any size therefore fill the chosen quality.
       g.DrawImage(e.Frame, destRect, New Rectangle(0, 0, e.Frame.Width, e.Frame.Height), GraphicsUnit.Pixel)
-      Me.Invoke(New RefreshDelegate(AddressOf Viewer.Refresh))
+      Me.BeginInvoke(New RefreshDelegate(AddressOf Viewer.Refresh))
       ' The original frame is saved, not the scaled copy. Saving comes after the display refresh.
       Snapshot(e.Frame)
     Catch ex As Exception

@@ -31,6 +31,12 @@ Public MustInherit Class ChannelSource
     Event LostDestination(ByVal sender As Object, ByVal e As CancelEventArgs)
     Event AuthorizationFailed(ByVal sender As Object, ByVal e As AuthorizationFailedEventArgs)
 
+    ''' <summary>
+    ''' Status of a source that is not running (Idle) and of one that runs (Ready).
+    ''' </summary>
+    Public Const IdleStatus As ChannelStatus = ChannelStatus.Disabled
+    Public Const ReadyStatus As ChannelStatus = ChannelStatus.Enabled
+
     Private myHelper As ConfigureHelper
     Public MustOverride ReadOnly Property Status() As ChannelStatus
     Public MustOverride ReadOnly Property VideoSupported() As Boolean

@@ -146,7 +146,7 @@ Public MustInherit Class ChannelSourceProvider
                     configurehelper.SetValue("Host", "http://" + args(0).Replace("http://", ""))
                     configurehelper.SetValue("Account", args(1))
                     configurehelper.SetValue("Password", args(2))
-                Case "cnet cic-901w", "cic-901w", "cnet cic-901l"
+                Case "cnet cic-901w", "cic-901w", "cnet cic-901l", "cic-901l"
                     If args.Length < 4 Then ReDim Preserve args(3)
                     If args(1) Is Nothing Then args(1) = "admin"
                     If args(2) Is Nothing Then args(2) = "admin"
@@ -155,12 +155,12 @@ Public MustInherit Class ChannelSourceProvider
                     configurehelper.SetValue("Account", args(1))
                     configurehelper.SetValue("Password", args(2))
                     configurehelper.SetValue("Further", args(3))
-                Case "210a", "211a", "212", "232+"
+                Case "210a", "211a", "212", "232+", "m-jpeg file"
                     If args.Length < 3 Then ReDim Preserve args(2)
                     configurehelper.SetValue("Host", "http://" + args(0).Replace("http://", ""))
                     configurehelper.SetValue("Account", args(1))
                     configurehelper.SetValue("Password", args(2))
-                Case "telvetia icatcher", "icatcher", "telvetia streamserver 1.x", "streamserver 1.x"
+                Case "telvetia icatcher", "icatcher", "telvetia streamserver 1.x", "streamserver 1.x", "streamserver"
                     If args.Length < 6 Then ReDim Preserve args(5)
                     If args(1) Is Nothing Then args(1) = "80"
                     ' The channel defaults to "1", which is stored as "01" after padding.

@@ -88,9 +88,13 @@ Namespace Sources
 					req.Method = "GET"
 					req.Credentials = ic
 
-					' The response stream also serves as the video stream that GetVideoStream
-					' returns.
-					Me._vdoStream = req.GetResponse.GetResponseStream()
+					' The picture is copied out of the response, which is then closed so its
+					' connection is freed; the copy is the video stream that GetVideoStream returns.
+					Using res As WebResponse = req.GetResponse
+						Me._vdoStream = New IO.MemoryStream
+						res.GetResponseStream.CopyTo(Me._vdoStream)
+					End Using
+					Me._vdoStream.Position = 0
 
 					img = New System.Drawing.Bitmap(_vdoStream)
 					OnNewFrame(New FrameEventArgs(img))
