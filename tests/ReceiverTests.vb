@@ -302,6 +302,29 @@ Public Class ReceiverTests
     End Sub
 
     <Fact>
+    Public Sub BadEntryReportsTheError()
+        WithWindow(Sub(window)
+                       Dim closer As New Thread(Sub() Answer(Of Form)(Sub(box) box.Close(), ""))
+                       closer.Start()
+                       window.CreateChannel("210A", "no address", PASSWORD, "Broken")
+                       Assert.True(closer.Join(20000))
+                       Assert.Null(window.Source)
+                       Assert.Equal(0, window.ChannelSourceInfos.Count)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EveryTenthLostConnectionAsksWhetherToAbort()
+        Dim port As Integer = camera.Port
+        camera.Stop()
+        WithWindow(Sub(window)
+                       window.CreateChannel("210A", "http://127.0.0.1:" & port, PASSWORD, "Gone")
+                       Assert.True(Answer(Of Form)(Sub(box) box.DialogResult = DialogResult.Yes, "Destination Unreachable"))
+                       Assert.True(WaitFor(Function() window.Source.Status = ChannelSource.IdleStatus))
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SelectDirectoryDialogListsTheSnapshotSubfolders()
         RunOnWindowThread(Sub()
                               Using dialog As New SelectDirectoryDialog

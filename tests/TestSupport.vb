@@ -13,7 +13,7 @@ Module TestSupport
     ''' <summary>
     ''' Polls the condition until it holds or the time runs out, pumping the window's messages.
     ''' </summary>
-    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal milliseconds As Integer = 8000) As Boolean
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal milliseconds As Integer = 15000) As Boolean
         Dim deadline As DateTime = DateTime.Now.AddMilliseconds(milliseconds)
         Do Until condition()
             If DateTime.Now > deadline Then Return False

@@ -168,8 +168,10 @@ Public Class CameraServer
             SendReply(client, "200 OK", "text/plain", Encoding.ASCII.GetBytes("OK" & vbLf))
         ElseIf lowerPath = "/video.cgi" OrElse lowerPath.EndsWith(".mjpg") Then
             StreamMultipart(client, target)
-        ElseIf lowerPath = "/cgi-bin/getimage.cgi" OrElse lowerPath = "/getdata.cgi" Then
+        ElseIf lowerPath = "/cgi-bin/getimage.cgi" Then
             StreamPrefixed(client, target, 45, True)
+        ElseIf lowerPath = "/getdata.cgi" Then
+            StreamPrefixed(client, target, 45, False)
         ElseIf lowerPath = "/cgi-bin/stream" AndAlso query.StartsWith("Video?Acc=") Then
             StreamPrefixed(client, target, 20, False)
         ElseIf lowerPath = "/cgi-bin/stream" AndAlso query.StartsWith("Video") Then
