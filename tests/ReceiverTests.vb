@@ -76,6 +76,8 @@ Public Class ReceiverTests
     Private ReadOnly historyFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(VideoReceiver).Assembly.Location), "history.log")
     Private ReadOnly snapshotFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "snapshots-" & Guid.NewGuid().ToString("N"))
 
+    Private ReadOnly userSnapshotPath As Object = Registry.LocalMachine.CreateSubKey("VideoReceiver").GetValue("SnapshotPath")
+
     Public Sub New()
         IO.File.Delete(historyFile)
         IO.Directory.CreateDirectory(IO.Path.Combine(snapshotFolder, "Holiday"))
@@ -86,6 +88,7 @@ Public Class ReceiverTests
         camera.Stop()
         IO.File.Delete(historyFile)
         IO.Directory.Delete(snapshotFolder, True)
+        If userSnapshotPath IsNot Nothing Then Registry.LocalMachine.CreateSubKey("VideoReceiver").SetValue("SnapshotPath", userSnapshotPath)
     End Sub
 
     Private ReadOnly Property Address() As String
