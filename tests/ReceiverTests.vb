@@ -115,14 +115,7 @@ Public Class ReceiverTests
     End Sub
 
     Private Shared Function FramesOf(ByVal window As TestReceiver, ByVal count As Integer) As Boolean
-        Dim frames As Integer = 0
-        Dim handler As ChannelSource.NewFrameEventHandler = Sub(s, e) Interlocked.Increment(frames)
-        Dim src As ChannelSource = window.Source
-        If src Is Nothing Then Return False
-        AddHandler src.NewFrame, handler
-        Dim ok As Boolean = WaitFor(Function() frames >= count)
-        RemoveHandler src.NewFrame, handler
-        Return ok
+        Return window.Source IsNot Nothing AndAlso WaitForFrames(window.Source, count, False)
     End Function
 
     ''' <summary>

@@ -24,14 +24,14 @@ Module TestSupport
     End Function
 
     ''' <summary>
-    ''' Enables the source and counts its frames until count have arrived; the source is left
-    ''' running.
+    ''' Counts the source's frames until count have arrived, enabling it first unless told not
+    ''' to; the source is left running.
     ''' </summary>
-    Public Function WaitForFrames(ByVal src As ChannelSource, ByVal count As Integer) As Boolean
+    Public Function WaitForFrames(ByVal src As ChannelSource, ByVal count As Integer, Optional ByVal enable As Boolean = True) As Boolean
         Dim frames As Integer = 0
         Dim handler As ChannelSource.NewFrameEventHandler = Sub(s, e) Interlocked.Increment(frames)
         AddHandler src.NewFrame, handler
-        src.Enable()
+        If enable Then src.Enable()
         Dim ok As Boolean = WaitFor(Function() frames >= count)
         RemoveHandler src.NewFrame, handler
         Return ok
