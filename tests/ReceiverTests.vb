@@ -76,7 +76,8 @@ Public Class ReceiverTests
     Private ReadOnly historyFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(VideoReceiver).Assembly.Location), "history.log")
     Private ReadOnly snapshotFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "snapshots-" & Guid.NewGuid().ToString("N"))
 
-    Private ReadOnly userSnapshotPath As Object = Registry.LocalMachine.CreateSubKey("VideoReceiver").GetValue("SnapshotPath")
+    Private ReadOnly userKeyExisted As Boolean = Registry.LocalMachine.OpenSubKey("VideoReceiver") IsNot Nothing
+    Private ReadOnly userSnapshotPath As Object = Registry.GetValue("HKEY_LOCAL_MACHINE\VideoReceiver", "SnapshotPath", Nothing)
 
     Public Sub New()
         IO.File.Delete(historyFile)
@@ -88,7 +89,15 @@ Public Class ReceiverTests
         camera.Stop()
         IO.File.Delete(historyFile)
         IO.Directory.Delete(snapshotFolder, True)
-        If userSnapshotPath IsNot Nothing Then Registry.LocalMachine.CreateSubKey("VideoReceiver").SetValue("SnapshotPath", userSnapshotPath)
+        If Not userKeyExisted Then
+            Registry.LocalMachine.DeleteSubKeyTree("VideoReceiver", False)
+            Return
+        End If
+        Using key As RegistryKey = Registry.LocalMachine.CreateSubKey("VideoReceiver")
+            If userSnapshotPath Is Nothing Then key.DeleteValue("SnapshotPath", False) Else key.SetValue("SnapshotPath", userSnapshotPath)
+            ' Mono writes a changed key out later; the test run may end before that.
+            key.Flush()
+        End Using
     End Sub
 
     Private ReadOnly Property Address() As String
