@@ -78,6 +78,9 @@ Public Class ReceiverTests
 
     Private ReadOnly userKeyExisted As Boolean = Registry.LocalMachine.OpenSubKey("VideoReceiver") IsNot Nothing
     Private ReadOnly userSnapshotPath As Object = Registry.GetValue("HKEY_LOCAL_MACHINE\VideoReceiver", "SnapshotPath", Nothing)
+    ' Mono keeps the user's key for protected data here and makes it on first use.
+    Private ReadOnly keyStore As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".mono", "keypairs")
+    Private ReadOnly keyStoreExisted As Boolean = IO.Directory.Exists(keyStore)
 
     Public Sub New()
         IO.File.Delete(historyFile)
@@ -89,6 +92,7 @@ Public Class ReceiverTests
         camera.Stop()
         IO.File.Delete(historyFile)
         IO.Directory.Delete(snapshotFolder, True)
+        If Not keyStoreExisted AndAlso IO.Directory.Exists(keyStore) Then IO.Directory.Delete(keyStore, True)
         If Not userKeyExisted Then
             Registry.LocalMachine.DeleteSubKeyTree("VideoReceiver", False)
             Return
@@ -163,6 +167,7 @@ Public Class ReceiverTests
                        Assert.Equal("Gate camera", window.Text)
                        Assert.True(FramesOf(window, 3))
                    End Sub)
+        Assert.DoesNotContain(PASSWORD, IO.File.ReadAllText(historyFile))
         WithWindow(Sub(window)
                        Dim info As ChannelSourceInfo = CType(window.ChannelSourceInfos(0), ChannelSourceInfo)
                        Assert.Equal("Gate camera", info.Name)
@@ -261,6 +266,14 @@ Public Class ReceiverTests
                        window.PressKey(Keys.Enter)
                        Assert.True(Answer(Of Form)(Sub(box) box.Close(), "Capture Snapshot"))
                        Assert.Equal(3, IO.Directory.GetFiles(snapshotFolder, "IMG*.jpg").Length)
+
+                       ' A save that fails ends the capture with a message; it is not tried again.
+                       IO.Directory.Delete(snapshotFolder, True)
+                       window.PressKey(Keys.Enter)
+                       Assert.True(Answer(Of Form)(Sub(box) box.Close(), "Capture Snapshot"), "No message for a failed save")
+                       IO.Directory.CreateDirectory(snapshotFolder)
+                       Assert.True(FramesOf(window, 2))
+                       Assert.Empty(IO.Directory.GetFiles(snapshotFolder))
                    End Sub)
     End Sub
 
@@ -337,6 +350,17 @@ Public Class ReceiverTests
                                   Application.DoEvents()
                                   Assert.Equal(snapshotFolder, dialog.CurrentPath)
                                   Assert.Equal({"..", IO.Path.Combine(snapshotFolder, "Holiday")}, dialog.DirList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+
+                                  ' A key other than Enter keeps the list and its selection; Enter on ".." goes up a level.
+                                  Dim keyDown As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                  dialog.DirList.Items(1).Selected = True
+                                  keyDown.Invoke(dialog.DirList, {New KeyEventArgs(Keys.Down)})
+                                  Assert.Equal("Holiday\", dialog.DirectoryName)
+                                  dialog.DirList.SelectedItems.Clear()
+                                  dialog.DirList.Items(0).Selected = True
+                                  keyDown.Invoke(dialog.DirList, {New KeyEventArgs(Keys.Enter)})
+                                  Assert.Equal(IO.Path.GetDirectoryName(snapshotFolder) & IO.Path.DirectorySeparatorChar, dialog.CurrentPath)
+                                  Assert.Contains(snapshotFolder, dialog.DirList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                               End Using
                           End Sub)
     End Sub

@@ -17,8 +17,8 @@ Public Class SelectDirectoryDialog
         Get
             If (DirList.SelectedIndices.Count > 0) Then
                 Dim i As Integer = DirList.SelectedIndices(0)
-                If (i.ToString <> "..") Then
-                    Return DirList.SelectedIndices(0).ToString + "\"
+                If (DirList.Items(i).Text <> "..") Then
+                    Return IO.Path.GetFileName(DirList.Items(i).Text) + "\"
                 End If
             End If
             Return String.Empty
@@ -46,18 +46,20 @@ Public Class SelectDirectoryDialog
     End Sub
 
     Private Sub DirList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DirList.KeyDown
-        If (DirectoryName = "..") Then
-            Dim tmpStr() As String = cPath.Split(","c)
-            For i As Integer = 0 To tmpStr.Length
-                cPath += tmpStr(i) + "\"
+        ' Only Enter moves: up a level on ".." (the root stays the root), else into the selected
+        ' folder. Other keys leave the list as it is, so the selection can move.
+        If (e.KeyCode = Keys.Enter AndAlso DirList.SelectedIndices.Count > 0 AndAlso DirList.SelectedItems(0).Text = "..") Then
+            Dim tmpStr() As String = cPath.TrimEnd("\"c, "/"c).Split("\"c, "/"c)
+            cPath = String.Empty
+            For i As Integer = 0 To Math.Max(tmpStr.Length - 2, 0)
+                cPath += tmpStr(i) + IO.Path.DirectorySeparatorChar
             Next
             notify()
         Else
-            ' Only Enter descends into the selected folder. Other keys just refresh the list.
             If (e.KeyCode = Keys.Enter) Then
                 cPath = cPath + "\" + DirectoryName + "\"
+                notify()
             End If
-            notify()
         End If
     End Sub
 
@@ -69,8 +71,11 @@ Public Class SelectDirectoryDialog
             key = Registry.LocalMachine.CreateSubKey("VideoReceiver")
             key.SetValue("SnapshotPath", System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName), RegistryValueKind.String)
         End If
+        key.Close()
         ' The key is reopened read-only because this only reads the path.
-        cPath = CStr(Registry.LocalMachine.OpenSubKey("VideoReceiver", False).GetValue("SnapshotPath"))
+        Using readKey As RegistryKey = Registry.LocalMachine.OpenSubKey("VideoReceiver", False)
+            cPath = CStr(readKey.GetValue("SnapshotPath"))
+        End Using
         notify()
     End Sub
 End Class

@@ -89,7 +89,17 @@ Public Class VideoReceiver
       Dim i As Integer
       For i = 0 To nodes.Count - 1
         node = CType(nodes.Item(i), Xml.XmlElement)
-        myInfos.Add(New ChannelSourceInfo(node.GetAttribute("name"), node.GetAttribute("location"), node.GetAttribute("params"), node.GetAttribute("description")))
+        ' The password, field 3 of params, is stored protected for the current user. A password
+        ' written in plain text by an older save is read as it stands.
+        Dim params As String() = node.GetAttribute("params").Split(","c)
+        If params.Length > 3 AndAlso params(3) <> String.Empty Then
+          Try
+            params(3) = System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(params(3)), Nothing, DataProtectionScope.CurrentUser))
+          Catch ex As Exception
+
+          End Try
+        End If
+        myInfos.Add(New ChannelSourceInfo(node.GetAttribute("name"), node.GetAttribute("location"), String.Join(",", params), node.GetAttribute("description")))
       Next
       nodes = Nothing
       node = Nothing
@@ -115,13 +125,17 @@ Public Class VideoReceiver
         node.SetAttribute("name", info.Name)
         node.SetAttribute("location", info.Location)
         node.SetAttribute("description", info.Description)
-        node.SetAttribute("params", info.Params)
+        Dim params As String() = info.Params.Split(","c)
+        If params.Length > 3 AndAlso params(3) <> String.Empty Then
+          params(3) = Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(params(3)), Nothing, DataProtectionScope.CurrentUser))
+        End If
+        node.SetAttribute("params", String.Join(",", params))
         rootnode.AppendChild(node)
       Next
       xdoc.AppendChild(rootnode)
       xdoc.Save(HISTORY_FILE_PATH)
     Catch ex As Exception
-
+      MessageBox.Show("Unable to save history!", "Save history")
     End Try
   End Sub
 
@@ -177,7 +191,14 @@ Public Class VideoReceiver
     ' Zero means capture is not armed. The message appears once, after the last armed frame.
     If snapshotCount <= 0 Then Exit Sub
     ' The fffff part keeps several frames saved within one second under different names.
-    img.Save(IO.Path.Combine(SnapshotPath, StaticFileName & Now.ToString("yyyyMMddhhmmss_fffff") & ".jpg"), Imaging.ImageFormat.Jpeg)
+    Try
+      img.Save(IO.Path.Combine(SnapshotPath, StaticFileName & Now.ToString("yyyyMMddhhmmss_fffff") & ".jpg"), Imaging.ImageFormat.Jpeg)
+    Catch ex As Exception
+      ' A failed save ends the capture, so it is not tried again on every frame.
+      snapshotCount = 0
+      MessageBox.Show("Unable to save snapshot!", "Capture Snapshot")
+      Exit Sub
+    End Try
     snapshotCount -= 1
     If snapshotCount = 0 Then
       MessageBox.Show("Capture Complete!", "Capture Snapshot", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -300,7 +321,7 @@ Public Class VideoReceiver
         ' This is recorded even when no source could be created.
         myCurrentChannelInfo = selected
       Catch ex As Exception
-
+        MessageBox.Show(ex.Message)
       End Try
       selected = Nothing
     End If
@@ -351,6 +372,7 @@ Public Class VideoReceiver
     ' disposed image. enableSource resumes them at the end.
     disableSource()
     If Viewer.Image IsNot Nothing Then
+      g.Dispose()
       Viewer.Image.Dispose()
       Viewer.Image = Nothing
     End If
