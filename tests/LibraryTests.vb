@@ -64,6 +64,11 @@ Public Class LibraryTests
         sources.Add(src)
         Assert.IsAssignableFrom(Of ISupportPTZ)(src)
         Assert.Equal(ChannelStatus.Disabled, src.Status)
+
+        ' The account and password go into the stream's address escaped.
+        nc800.Account = "ad&min"
+        nc800.Password = "a#b"
+        Assert.Equal("/cgi-bin/Stream?Video?Acc=ad%26min?Pwd=a%23b?webcamPWD=RootCookie00000", nc800.URI.PathAndQuery)
     End Sub
 
     <Fact>
@@ -163,7 +168,7 @@ Public Class LibraryTests
         Assert.Equal(PTZType.Failed, nc800.Zoom(1))
 
         Dim m6830 As ISupportPTZ = CType(CreateForStandIn("M6830", PASSWORD), ISupportPTZ)
-        m6830.FocusTo(New Point(-1, 2), 0)
+        Assert.Equal(PTZType.Hardware, m6830.FocusTo(New Point(-1, 2), 0))
         Assert.Equal(-1, camera.Pan)
         Assert.Equal(2, camera.Tilt)
         m6830.Reset()
@@ -172,6 +177,7 @@ Public Class LibraryTests
 
         Dim refused As ISupportPTZ = CType(CreateForStandIn("M6830", "wrong"), ISupportPTZ)
         Assert.Equal(PTZType.Failed, refused.Pan(1))
+        Assert.Equal(PTZType.Failed, refused.FocusTo(New Point(1, 0), 0))
         Assert.Equal(0, camera.Pan)
     End Sub
 
@@ -180,6 +186,7 @@ Public Class LibraryTests
         Dim nc1200 As ChannelSource = CreateForStandIn("NC1200", PASSWORD)
         Dim picture As IImageFormatConfiguratable = CType(nc1200, IImageFormatConfiguratable)
         Dim rate As IRatable = CType(nc1200, IRatable)
+        Assert.Equal(70, picture.Quality)
         Assert.Equal(0, picture.Brightness)
         Assert.Equal(10, rate.getRate())
 

@@ -244,15 +244,15 @@ Class ISSCFinder
         Dim alist As New ArrayList
         Dim s As String, cardcount As Integer, IPCamCount As Integer
         For cardcount = 0 To getCountOfNIC() - 1
-            ' Preallocates the string that is passed ByRef to the native getters. It is reset
-            ' for each adapter.
-            s = "12345678901234567890123456789012345678901234567890"
             useIndexOfNIC(cardcount)
             ' Blocks the calling thread 4 s per adapter before the camera count is read, so
             ' three adapters take at least 12 s.
             Threading.Thread.Sleep(4000)
             For IPCamCount = 0 To getCountOfIPCam() - 1
-                getInfoOfIPCam_IP(IPCamCount, s)
+                ' Preallocates the string that is passed ByRef to the native getter. It is reset
+                ' for each camera, and a camera whose address can't be read is skipped.
+                s = "12345678901234567890123456789012345678901234567890"
+                If Not getInfoOfIPCam_IP(IPCamCount, s) Then Continue For
                 ' Each camera found gets a new M-JPEG settings object with "/video.cgi" as its
                 ' video path.
                 Dim httpDeviceSetting As New NetworkDeviceConfigureHelper("M-JPEG Module", "ISSC", GetType(Sources.CSMJPEG_StaticPrefix), False)

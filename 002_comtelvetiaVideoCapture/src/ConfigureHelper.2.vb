@@ -441,7 +441,7 @@ Public Class NetworkDeviceConfigureHelper
             ' only while patterns are added in enum order starting at Video. A missing
             ' position throws, and the Catch below turns that into an empty path.
             GetPathPatten = myPattens(CInt(type))
-            GetPathPatten = GetPathPatten.Replace("[Account]", Account).Replace("[Password]", Password).Replace("[Channel]", Channel)
+            GetPathPatten = GetPathPatten.Replace("[Account]", Uri.EscapeDataString(Account)).Replace("[Password]", Uri.EscapeDataString(Password)).Replace("[Channel]", Channel)
         Catch e As Exception
             GetPathPatten = String.Empty
             Debug.WriteLine(e.Message)

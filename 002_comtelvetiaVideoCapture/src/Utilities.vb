@@ -26,10 +26,9 @@ Module Utilities
 		Dim result As String = String.Empty
 			Dim req As System.Net.WebRequest = System.Net.WebRequest.Create(New Uri(url, PathAndQuery))
 
-			Dim rdr As New IO.StreamReader(req.GetResponse.GetResponseStream(), System.Text.Encoding.ASCII)
-			result = rdr.ReadToEnd
-			rdr.Close()
-			rdr = Nothing
+			Using rdr As New IO.StreamReader(req.GetResponse.GetResponseStream(), System.Text.Encoding.ASCII)
+				result = rdr.ReadToEnd
+			End Using
 			req = Nothing
 		Return result
 	End Function
@@ -44,20 +43,19 @@ Module Utilities
 			If value.Equals(String.Empty) Then
 				req.Method = "GET"
 
-				Dim rdr As New IO.StreamReader(req.GetResponse.GetResponseStream(), System.Text.Encoding.ASCII)
-
-				result = rdr.ReadToEnd
-				rdr.Close()
+				Using rdr As New IO.StreamReader(req.GetResponse.GetResponseStream(), System.Text.Encoding.ASCII)
+					result = rdr.ReadToEnd
+				End Using
 
 			Else
 				req.Method = "POST"
 
-				Dim wrt As New IO.StreamWriter(req.GetRequestStream)
-				wrt.Write(value)
-				wrt.Close()
-				Dim rdr As New IO.StreamReader(req.GetResponse.GetResponseStream(), System.Text.Encoding.ASCII)
-				result = rdr.ReadToEnd
-				rdr.Close()
+				Using wrt As New IO.StreamWriter(req.GetRequestStream)
+					wrt.Write(value)
+				End Using
+				Using rdr As New IO.StreamReader(req.GetResponse.GetResponseStream(), System.Text.Encoding.ASCII)
+					result = rdr.ReadToEnd
+				End Using
 			End If
 		req = Nothing
 

@@ -263,6 +263,7 @@ Namespace Sources
 							Try
 								' If no data came before the first marker, ImageStream is empty,
 								' decoding fails and LostFrame is raised.
+								ImageStream.Position = 0
 								Dim img As New Drawing.Bitmap(ImageStream)
 								Dim efa As New FrameEventArgs(img)
 								OnNewFrame(efa)
@@ -293,7 +294,7 @@ Namespace Sources
 					Debug.WriteLine(ex.Message)
 					Debug.WriteLine(ex.StackTrace)
 				Finally
-					If soc IsNot Nothing AndAlso soc.Connected Then
+					If soc IsNot Nothing Then
 						soc.Close()
 					End If
 				End Try
@@ -482,7 +483,7 @@ Namespace Sources
 				End If
 				If soc Is Nothing Then Return False
 
-				soc.Send(buffer, buffer.Length, SocketFlags.DontRoute)
+				soc.Send(buffer, buffer.Length, SocketFlags.None)
 				soc.Close()
 				Return True
 			Catch ex As Exception

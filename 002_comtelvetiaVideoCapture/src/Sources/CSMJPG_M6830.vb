@@ -32,9 +32,10 @@ Class CSMJPG_M6830
         End Get
     End Property
     Public Function FocusTo(ByVal relativePos As System.Drawing.Point, ByVal zoom As Double) As Functions.PTZType Implements Functions.ISupportPTZ.FocusTo
-        Pan(relativePos.X)
-        Tilt(relativePos.Y)
-        Me.Zoom(zoom)
+        ' Failed if the pan or the tilt failed, or a zoom was asked for and failed.
+        FocusTo = Pan(relativePos.X)
+        If Tilt(relativePos.Y) = PTZType.Failed Then FocusTo = PTZType.Failed
+        If Me.Zoom(zoom) = PTZType.Failed AndAlso zoom <> 0 Then FocusTo = PTZType.Failed
     End Function
     Public ReadOnly Property HardwarePanBoundary() As Double Implements ISupportPTZ.HardwarePanBoundary
         Get

@@ -13,7 +13,7 @@ Partial Friend Class CSMJPG_NC1200
     Protected myLoc As Uri
     ''' <summary>
     ''' Cache of the last getimagectrl.cgi reply, with keys and values lowercased. Every getter
-    ''' except Quality fills it first if no download has succeeded yet.
+    ''' fills it first if no download has succeeded yet.
     ''' </summary>
     Protected mySettings As NameValueCollection
     ''' <summary>
@@ -308,8 +308,8 @@ Partial Friend Class CSMJPG_NC1200
 
     Public Property Quality() As Double Implements Functions.IImageFormatConfiguratable.Quality
         Get
-            ' Unlike the other getters, this reads the cache without a first download. Any
-            ' compression value other than 0, 1 or 2 returns 0.
+            EnsureFirstSettingDownload()
+            ' Any compression value other than 0, 1 or 2 returns 0.
             Select Case (Me.mySettings.Item("compression"))
                 Case "0" : Return 50
                 Case "1" : Return 70

@@ -298,19 +298,24 @@ Namespace Sources
 					Dim req As System.Net.HttpWebRequest = WebRequest.Create(_url)
 					req.Method = _method
 					req.Timeout = 2000
-					Dim stream As IO.Stream = req.GetResponse().GetResponseStream()
 					Dim size As Integer
 					Dim im As New IO.MemoryStream()
-					stream.Read(New Byte(8) {}, 0, 8)
-					Do
-						size = stream.Read(buffer, 0, bufferSize)
-						If size = 0 Then
-							Exit Do
-						End If
-						im.Write(buffer, 0, size)
-					Loop
-					stream.Close()
-					OnNewFrame(New FrameEventArgs(New System.Drawing.Bitmap(CType(im, System.IO.Stream))))
+					' Closing the stream, also when a read fails, frees the response's connection.
+					Using stream As IO.Stream = req.GetResponse().GetResponseStream()
+						stream.Read(New Byte(8) {}, 0, 8)
+						Do
+							size = stream.Read(buffer, 0, bufferSize)
+							If size = 0 Then
+								Exit Do
+							End If
+							im.Write(buffer, 0, size)
+						Loop
+					End Using
+					im.Position = 0
+					' As in the base class, the bitmap is disposed once NewFrame returns.
+					Dim img As New System.Drawing.Bitmap(CType(im, System.IO.Stream))
+					OnNewFrame(New FrameEventArgs(img))
+					img.Dispose()
 					' After the frame event, GetVideoStream returns the memory stream holding the
 					' last complete frame.
 					Me._vdoStream = im
