@@ -79,6 +79,7 @@ Public Class SelectHistoryDialog
             info.Params = channelInfo.Params
             info.Description = channelInfo.Description
         End If
+        smallDialog.Dispose()
 
     End Sub
 End Class

@@ -364,6 +364,7 @@ Public Class VideoReceiver
       ' Relies on the key that Load creates when it is missing.
       Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("VideoReceiver", True)
       key.SetValue("SnapshotPath", SnapshotPath, Microsoft.Win32.RegistryValueKind.String)
+      key.Close()
     End If
   End Sub
 
@@ -682,7 +683,8 @@ Public Class VideoReceiver
       key.SetValue("SnapshotPath", tmp, Microsoft.Win32.RegistryValueKind.String)
     End If
     ' Reads the value back whether it was just written or already present.
-    SnapshotPath = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("VideoReceiver", False).GetValue("SnapshotPath"), String)
+    SnapshotPath = CType(key.GetValue("SnapshotPath"), String)
+    key.Close()
     LoadHistory()
   End Sub
 
