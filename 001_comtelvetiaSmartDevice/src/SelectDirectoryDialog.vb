@@ -71,11 +71,8 @@ Public Class SelectDirectoryDialog
             key = Registry.LocalMachine.CreateSubKey("VideoReceiver")
             key.SetValue("SnapshotPath", System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName), RegistryValueKind.String)
         End If
+        cPath = CStr(key.GetValue("SnapshotPath"))
         key.Close()
-        ' The key is reopened read-only because this only reads the path.
-        Using readKey As RegistryKey = Registry.LocalMachine.OpenSubKey("VideoReceiver", False)
-            cPath = CStr(readKey.GetValue("SnapshotPath"))
-        End Using
         notify()
     End Sub
 End Class
