@@ -115,7 +115,7 @@ Public Class OpenChannelDialog
         If infos IsNot Nothing AndAlso infos.Count > 0 Then
             For Each info As ChannelSourceInfo In infos
                 Dim params() As String = info.Params.Split(","c)
-                Select Case CStr(CType(Me.cbDevType.SelectedItem, String))
+                Select Case CStr(Me.cbDevType.SelectedItem)
                     Case "Snapshot", "M-JPEG Static Prefix", "M-JPEG SQ Module", "Snapshot QNAP", "M6810", "M6820"
                         If params.Length > 0 AndAlso params(0) <> String.Empty Then
                             cbURL.Items.Add(params(0))

@@ -313,7 +313,7 @@ Namespace Sources
 					End Using
 					im.Position = 0
 					' As in the base class, the bitmap is disposed once NewFrame returns.
-					Dim img As New System.Drawing.Bitmap(CType(im, System.IO.Stream))
+					Dim img As New System.Drawing.Bitmap(im)
 					OnNewFrame(New FrameEventArgs(img))
 					img.Dispose()
 					' After the frame event, GetVideoStream returns the memory stream holding the
