@@ -39,7 +39,6 @@ Module Utilities
 	Public Function uploadProperty(ByVal url As Uri, ByVal PathAndQuery As String, Optional ByVal value As String = "") As String
 		Dim req As System.Net.WebRequest = System.Net.WebRequest.Create(New Uri(url, PathAndQuery))
 		Dim result As String = String.Empty
-		Dim path = New Uri(url, PathAndQuery).AbsoluteUri
 			If value.Equals(String.Empty) Then
 				req.Method = "GET"
 

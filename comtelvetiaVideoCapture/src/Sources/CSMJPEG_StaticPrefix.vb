@@ -468,9 +468,6 @@ Namespace Sources
 			Dim hd As String = "GET " & msg & " HTTP/1.1" & ControlChars.CrLf & "Host: " & Me.server & ControlChars.CrLf & "Connection: Close" & ControlChars.CrLf & "Authorization: Basic " & Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(String.Format("{0}:{1}", account, pwd))) & ControlChars.CrLf & ControlChars.CrLf
 
 			Dim buffer() As Byte = System.Text.Encoding.ASCII.GetBytes(hd)
-			Dim cache As Byte()
-			cache = New Byte(myBufferSize - 1) {}
-			Dim size As Integer = 1
 
 			Try
 

@@ -137,11 +137,10 @@ Class CSMJPG_M6830
         Dim IsSuccess As Boolean
         Dim req As System.Net.WebRequest = Nothing
         Dim res As System.Net.WebResponse = Nothing
-        Dim uri As Uri = HostURL
         Try
             ' A path starting with "/" replaces the host URI's path and keeps only the scheme,
             ' host and port.
-            req = System.Net.WebRequest.Create(New Uri(uri, msg))
+            req = System.Net.WebRequest.Create(New Uri(HostURL, msg))
             req.Credentials = Me.NC
             res = req.GetResponse()
             IsSuccess = True

@@ -48,8 +48,7 @@ Partial Friend Class CSMJPG_NC1200
     Protected Overridable Sub setProperty(ByVal field As String, ByVal value As String)
         ' Lowercased to match the cache keys that UpdateImageSettings writes.
         field = field.ToLower
-        Dim rtn As String = _
-            Me.uploadProperty("/cgi-bin/setimagectrl.cgi?" + field + "=" + value)
+        Me.uploadProperty("/cgi-bin/setimagectrl.cgi?" + field + "=" + value)
         ' The cache is re-read after every write, so it holds what the camera reports, not what
         ' was sent.
         Me.UpdateImageSettings()
