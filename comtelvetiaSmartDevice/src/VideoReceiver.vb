@@ -502,7 +502,7 @@ Public Class VideoReceiver
     defaultSnapshotCount = 15
   End Sub
 
-  Private Sub mmiSshot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mmiSshot.Click, mmiSshot.Click
+  Private Sub mmiSshot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mmiSshot.Click
     enableSnapshot()
   End Sub
 
