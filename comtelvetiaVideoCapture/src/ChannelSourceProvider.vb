@@ -242,17 +242,17 @@ Class ISSCFinder
         initial()
 
         Dim alist As New ArrayList
-        Dim s As String, cardcount As Integer, IPCamCount As Integer
-        For cardcount = 0 To getCountOfNIC() - 1
-            useIndexOfNIC(cardcount)
+        Dim s As String, cardIndex As Integer, camIndex As Integer
+        For cardIndex = 0 To getCountOfNIC() - 1
+            useIndexOfNIC(cardIndex)
             ' Blocks the calling thread 4 s per adapter before the camera count is read, so
             ' three adapters take at least 12 s.
             Threading.Thread.Sleep(4000)
-            For IPCamCount = 0 To getCountOfIPCam() - 1
+            For camIndex = 0 To getCountOfIPCam() - 1
                 ' Preallocates the string that is passed ByRef to the native getter. It is reset
                 ' for each camera, and a camera whose address can't be read is skipped.
                 s = "12345678901234567890123456789012345678901234567890"
-                If Not getInfoOfIPCam_IP(IPCamCount, s) Then Continue For
+                If Not getInfoOfIPCam_IP(camIndex, s) Then Continue For
                 ' Each camera found gets a new M-JPEG settings object with "/video.cgi" as its
                 ' video path.
                 Dim httpDeviceSetting As New NetworkDeviceConfigureHelper("M-JPEG Module", "ISSC", GetType(Sources.CSMJPEG_StaticPrefix), False)
